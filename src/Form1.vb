@@ -33,10 +33,15 @@ Public Class Form1
         For Each strtarget As String In foobarraykill
             Dim psProcess() As Process = Process.GetProcessesByName(strtarget)
             For Each pbarc As Process In psProcess
-                pbarc.Kill()
                 ' Waiting for exit means the files deleted below are no longer held open by a
-                ' running process.
-                pbarc.WaitForExit()
+                ' running process. A process that has already exited, or that may not be ended,
+                ' is passed over, as the steps below and the shell's restart must still run.
+                Try
+                    pbarc.Kill()
+                    pbarc.WaitForExit()
+                Catch ex As Exception
+
+                End Try
             Next
         Next
 
@@ -90,12 +95,18 @@ Public Class Form1
         '레지스트리삭제
         For Each regbase As String In hklmshellremovereg
             ' The key is opened first only to test that it exists, because DeleteSubKeyTree throws
-            ' on a missing key. Deleting under HKLM needs administrator rights.
+            ' on a missing key. Deleting under HKLM needs administrator rights; without them the
+            ' failure is swallowed, as for the files, and the report button shows what is left.
             Dim lml As Microsoft.Win32.RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey(regbase)
             If lml Is Nothing Then
                 Continue For
             Else
-                Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree(regbase)
+                lml.Close()
+                Try
+                    Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree(regbase)
+                Catch ex As Exception
+
+                End Try
             End If
 
         Next
@@ -112,9 +123,11 @@ Public Class Form1
             resu = regkey.GetValue(regstartup)
 
             If resu Is Nothing Then
+                regkey.Close()
                 Continue For
             Else
                 regkey.DeleteValue(regstartup)
+                regkey.Close()
             End If
         Next
         '레지삭제끝------------
@@ -135,28 +148,14 @@ Public Class Form1
 
         ' CurDir is the working directory, which need not be the folder the program is in.
         Dim conssols As System.IO.StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(CurDir() & "\Soltezo.com_report.txt", True)
+        ' Closed in Finally, so that a failure while writing leaves no open, unflushed report behind.
+        Try
 
-        conssols.WriteLine(DateValue(Now) & " " & TimeValue(Now) & " 악성코드 검사항목입니다." & vbCrLf & minusline & vbCrLf & "제작 : http://soltezo.com " & vbCrLf & "배포 : http://soltezo.tistory.com" & vbCrLf & minusline & vbCrLf)
-        conssols.WriteLine("파일검사" & vbCrLf & minusline)
-        Dim foobararray() As String = systemdelete.Split(New Char() {" "c}) '파일list분리
-        For Each filess As String In foobararray
-            Dim pbarcss As Object = Environ("windir") & "\system32\" & filess
-
-            If My.Computer.FileSystem.FileExists(pbarcss) Then
-                conssols.WriteLine(pbarcss & " : 있음")
-            Else
-                conssols.WriteLine(pbarcss & " : 없음")
-            End If
-        Next
-
-
-        '임시폴더는 시스템변수로 주기때문에 사실상 출력만 한다. 따라서 빈문자열인 경우는 출력하지않는다.
-        If tempdelete.Length = 0 Then
-
-        Else
-            Dim foobararraytemp() As String = tempdelete.Split(New Char() {" "c}) '파일list분리(임시폴더)
-            For Each filesstemp As String In foobararraytemp
-                Dim pbarcss As Object = Environ("userprofile") & "\Microsoft\" & filesstemp
+            conssols.WriteLine(DateValue(Now) & " " & TimeValue(Now) & " 악성코드 검사항목입니다." & vbCrLf & minusline & vbCrLf & "제작 : http://soltezo.com " & vbCrLf & "배포 : http://soltezo.tistory.com" & vbCrLf & minusline & vbCrLf)
+            conssols.WriteLine("파일검사" & vbCrLf & minusline)
+            Dim foobararray() As String = systemdelete.Split(New Char() {" "c}) '파일list분리
+            For Each filess As String In foobararray
+                Dim pbarcss As Object = Environ("windir") & "\system32\" & filess
 
                 If My.Computer.FileSystem.FileExists(pbarcss) Then
                     conssols.WriteLine(pbarcss & " : 있음")
@@ -165,37 +164,58 @@ Public Class Form1
                 End If
             Next
 
-        End If
 
+            '임시폴더는 시스템변수로 주기때문에 사실상 출력만 한다. 따라서 빈문자열인 경우는 출력하지않는다.
+            If tempdelete.Length = 0 Then
 
-        conssols.WriteLine(vbCrLf & "레지스트리검사" & vbCrLf & minusline)
-
-        '시작프로그램등록 리네임확인
-        Dim foobararraystchk() As String = startupregdel.Split(New Char() {","c}) '시작프로그램 레지분리
-        For Each regstartup As String In foobararraystchk
-            Dim regkey As Microsoft.Win32.RegistryKey
-            Dim resu As String
-            regkey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True)
-            resu = regkey.GetValue(regstartup)
-
-
-            If resu Is Nothing Then
-                conssols.WriteLine("HKCU..Run - " & regstartup & " : 없음")
             Else
-                conssols.WriteLine("HKCU..Run - " & regstartup & " : 있음")
-            End If
-        Next
+                Dim foobararraytemp() As String = tempdelete.Split(New Char() {" "c}) '파일list분리(임시폴더)
+                For Each filesstemp As String In foobararraytemp
+                    Dim pbarcss As Object = Environ("userprofile") & "\Microsoft\" & filesstemp
 
-        For Each regbase As String In hklmshellremovereg '실제 검사할 레지리스트 배열
-            Dim rdd As Microsoft.Win32.RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey(regbase, True)
-            If rdd Is Nothing Then
-                conssols.WriteLine("HKLM\" & regbase & " : 없음")
-            Else
-                conssols.WriteLine("HKLM\" & regbase & " : 있음")
-            End If
-        Next
+                    If My.Computer.FileSystem.FileExists(pbarcss) Then
+                        conssols.WriteLine(pbarcss & " : 있음")
+                    Else
+                        conssols.WriteLine(pbarcss & " : 없음")
+                    End If
+                Next
 
-        conssols.Close()
+            End If
+
+
+            conssols.WriteLine(vbCrLf & "레지스트리검사" & vbCrLf & minusline)
+
+            '시작프로그램등록 리네임확인
+            Dim foobararraystchk() As String = startupregdel.Split(New Char() {","c}) '시작프로그램 레지분리
+            For Each regstartup As String In foobararraystchk
+                Dim regkey As Microsoft.Win32.RegistryKey
+                Dim resu As String
+                regkey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True)
+                resu = regkey.GetValue(regstartup)
+                regkey.Close()
+
+
+                If resu Is Nothing Then
+                    conssols.WriteLine("HKCU..Run - " & regstartup & " : 없음")
+                Else
+                    conssols.WriteLine("HKCU..Run - " & regstartup & " : 있음")
+                End If
+            Next
+
+            For Each regbase As String In hklmshellremovereg '실제 검사할 레지리스트 배열
+                ' Opened read-only: only whether the key exists is checked, which needs no administrator rights.
+                Dim rdd As Microsoft.Win32.RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey(regbase)
+                If rdd Is Nothing Then
+                    conssols.WriteLine("HKLM\" & regbase & " : 없음")
+                Else
+                    rdd.Close()
+                    conssols.WriteLine("HKLM\" & regbase & " : 있음")
+                End If
+            Next
+
+        Finally
+            conssols.Close()
+        End Try
         ' The path is quoted because the working directory may contain spaces.
         Shell("notepad.exe """ & CurDir() & "\Soltezo.com_report.txt""", AppWinStyle.NormalFocus)
     End Sub

@@ -20,6 +20,19 @@ Public Class Form1Tests
         Return False
     End Function
 
+    ' Clicks a button of a shown Form1. MsgBox is modal: a timer answers each message box that the click opens.
+    Private Shared Sub ClickAnswering(button As String)
+        Using form As Form1 = ShownForm(), answer As New Timer With {.Interval = 200}
+            AddHandler answer.Tick, Sub()
+                                        For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f IsNot form).ToList()
+                                            box.Close()
+                                        Next
+                                    End Sub
+            answer.Start()
+            CType(form.Controls(button), Button).PerformClick()
+        End Using
+    End Sub
+
     <Fact>
     Public Sub StartListsTheDeleteTargets()
         Using form As Form1 = ShownForm()
@@ -45,19 +58,19 @@ Public Class Form1Tests
         Dim koking As String = Path.Combine(Environ("HOME"), "koking")
         File.Copy("/bin/sleep", koking, True)
         Dim spyware As Process = Process.Start(koking, "30")
+        ' One of another user, which only an administrator may end: the job passes over it. It is started
+        ' through sh, as Mono names a process of its own by what it started.
+        Const AsOther As String = "setpriv --reuid=nobody --regid=nogroup --clear-groups "
+        Process.Start("sh", "-c '" & AsOther & koking & " 30 &'")
+        For i As Integer = 1 To 100
+            If Process.GetProcessesByName("koking").Length = 2 Then Exit For
+            Threading.Thread.Sleep(50)
+        Next
 
-        ' MsgBox is modal: a timer answers each message box the job opens.
-        Using form As Form1 = ShownForm(), answer As New Timer With {.Interval = 200}
-            AddHandler answer.Tick, Sub()
-                                        For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f IsNot form).ToList()
-                                            box.Close()
-                                        Next
-                                    End Sub
-            answer.Start()
-            CType(form.Controls("Button1"), Button).PerformClick()
-        End Using
+        ClickAnswering("Button1")
 
         Assert.NotEqual(0, spyware.ExitCode)
+        Process.Start("sh", "-c '" & AsOther & "pkill -x koking'").WaitForExit()
         Assert.Equal({"other.dll"}, Directory.GetFiles(system32).Select(Function(f) Path.GetFileName(f)))
         Assert.Null(Registry.LocalMachine.OpenSubKey("SOFTWARE\Classes\CLSID\MNDOWN"))
         Assert.Null(Registry.LocalMachine.OpenSubKey("SOFTWARE\Classes\IEHlprObj.IEHlprObj"))
@@ -65,6 +78,24 @@ Public Class Form1Tests
         Using run As RegistryKey = Registry.CurrentUser.OpenSubKey(RunKey)
             Assert.Null(run.GetValue("aaaa_hg"))
             Assert.Equal("y", run.GetValue("other"))
+        End Using
+        Assert.True(LogHas("explorer.exe: started"))
+
+        ' Without administrator rights, where HKLM can't be changed, the key stays and the job goes on.
+        Registry.LocalMachine.CreateSubKey("SOFTWARE\Classes\CLSID\MNDOWN").Close()
+        Using run As RegistryKey = Registry.CurrentUser.OpenSubKey(RunKey, True)
+            run.SetValue("King_ko", "x")
+        End Using
+        File.Delete(Environ("STUBS_LOG"))
+        Process.Start("chmod", "-R a-w " & Environ("MONO_REGISTRY_PATH")).WaitForExit()
+        Try
+            ClickAnswering("Button1")
+        Finally
+            Process.Start("chmod", "-R u+w " & Environ("MONO_REGISTRY_PATH")).WaitForExit()
+        End Try
+        Assert.NotNull(Registry.LocalMachine.OpenSubKey("SOFTWARE\Classes\CLSID\MNDOWN"))
+        Using run As RegistryKey = Registry.CurrentUser.OpenSubKey(RunKey)
+            Assert.Null(run.GetValue("King_ko"))
         End Using
         Assert.True(LogHas("explorer.exe: started"))
     End Sub
