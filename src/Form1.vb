@@ -29,16 +29,16 @@ Public Class Form1
         System.Threading.Thread.Sleep(500)
         
         '프로세스kill
-        Dim foobarraykill() As String = killprocess.Split(New Char() {" "c}) '프로세스를 분할
-        For Each strtarget As String In foobarraykill
+        Dim killnames() As String = killprocess.Split(New Char() {" "c}) '프로세스를 분할
+        For Each strtarget As String In killnames
             Dim psProcess() As Process = Process.GetProcessesByName(strtarget)
-            For Each pbarc As Process In psProcess
+            For Each proc As Process In psProcess
                 ' Waiting for exit means the files deleted below are no longer held open by a
                 ' running process. A process that has already exited, or that may not be ended,
                 ' is passed over, as the steps below and the shell's restart must still run.
                 Try
-                    pbarc.Kill()
-                    pbarc.WaitForExit()
+                    proc.Kill()
+                    proc.WaitForExit()
                 Catch ex As Exception
 
                 End Try
@@ -48,17 +48,17 @@ Public Class Form1
         '프로세스kill끝 -----------------
         System.Threading.Thread.Sleep(1000)
         '파일삭제
-        Dim foobararray() As String = systemdelete.Split(New Char() {" "c}) '파일list분리
-        For Each filess As String In foobararray
-            Dim psProcess As Object = Environ("windir") & "\system32\" & filess
+        Dim systemfiles() As String = systemdelete.Split(New Char() {" "c}) '파일list분리
+        For Each filename As String In systemfiles
+            Dim filepath As Object = Environ("windir") & "\system32\" & filename
 
-            If System.IO.File.Exists(psProcess) Then
+            If System.IO.File.Exists(filepath) Then
                 Try
                     ' Setting only Archive clears ReadOnly, Hidden and System, which would
                     ' otherwise make Delete fail on a read-only file. Any remaining failure is
                     ' swallowed, and the report button shows what is left.
-                    System.IO.File.SetAttributes(psProcess, IO.FileAttributes.Archive)
-                    System.IO.File.Delete(psProcess)
+                    System.IO.File.SetAttributes(filepath, IO.FileAttributes.Archive)
+                    System.IO.File.Delete(filepath)
                 Catch ex As Exception
 
                 End Try
@@ -70,17 +70,17 @@ Public Class Form1
         Next
 
 
-        Dim foobararraytemp() As String = tempdelete.Split(New Char() {" "c}) '파일list분리(임시폴더)
-        For Each filesstemp As String In foobararraytemp
+        Dim tempfiles() As String = tempdelete.Split(New Char() {" "c}) '파일list분리(임시폴더)
+        For Each tempname As String In tempfiles
             ' With tempdelete empty, Split gives one empty entry, so this path is the
             ' %userprofile%\Microsoft\ folder itself. File.Exists is false for a folder, so
             ' nothing is deleted.
-            Dim pbarcss As Object = Environ("userprofile") & "\Microsoft\" & filesstemp
+            Dim temppath As Object = Environ("userprofile") & "\Microsoft\" & tempname
 
-            If System.IO.File.Exists(pbarcss) Then
+            If System.IO.File.Exists(temppath) Then
                 Try
-                    System.IO.File.SetAttributes(pbarcss, IO.FileAttributes.Archive)
-                    System.IO.File.Delete(pbarcss)
+                    System.IO.File.SetAttributes(temppath, IO.FileAttributes.Archive)
+                    System.IO.File.Delete(temppath)
                 Catch ex As Exception
 
                 End Try
@@ -97,11 +97,11 @@ Public Class Form1
             ' The key is opened first only to test that it exists, because DeleteSubKeyTree throws
             ' on a missing key. Deleting under HKLM needs administrator rights; without them the
             ' failure is swallowed, as for the files, and the report button shows what is left.
-            Dim lml As Microsoft.Win32.RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey(regbase)
-            If lml Is Nothing Then
+            Dim hklmkey As Microsoft.Win32.RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey(regbase)
+            If hklmkey Is Nothing Then
                 Continue For
             Else
-                lml.Close()
+                hklmkey.Close()
                 Try
                     Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree(regbase)
                 Catch ex As Exception
@@ -112,17 +112,17 @@ Public Class Form1
         Next
 
         '시작프로그램 제거
-        Dim foobararrayst() As String = startupregdel.Split(New Char() {","c}) '시작프로그램 레지분리
-        For Each regstartup As String In foobararrayst
+        Dim startupnames() As String = startupregdel.Split(New Char() {","c}) '시작프로그램 레지분리
+        For Each regstartup As String In startupnames
             Dim regkey As Microsoft.Win32.RegistryKey
-            Dim resu As String
+            Dim runvalue As String
             ' The key is opened writable so that DeleteValue is allowed.
             regkey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True)
             ' GetValue returns Nothing for an absent value. DeleteValue would throw on it, so only
             ' present names reach it.
-            resu = regkey.GetValue(regstartup)
+            runvalue = regkey.GetValue(regstartup)
 
-            If resu Is Nothing Then
+            If runvalue Is Nothing Then
                 regkey.Close()
                 Continue For
             Else
@@ -147,20 +147,20 @@ Public Class Form1
         End If
 
         ' CurDir is the working directory, which need not be the folder the program is in.
-        Dim conssols As System.IO.StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(CurDir() & "\Soltezo.com_report.txt", True)
+        Dim report As System.IO.StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(CurDir() & "\Soltezo.com_report.txt", True)
         ' Closed in Finally, so that a failure while writing leaves no open, unflushed report behind.
         Try
 
-            conssols.WriteLine(DateValue(Now) & " " & TimeValue(Now) & " 악성코드 검사항목입니다." & vbCrLf & minusline & vbCrLf & "제작 : http://soltezo.com " & vbCrLf & "배포 : http://soltezo.tistory.com" & vbCrLf & minusline & vbCrLf)
-            conssols.WriteLine("파일검사" & vbCrLf & minusline)
-            Dim foobararray() As String = systemdelete.Split(New Char() {" "c}) '파일list분리
-            For Each filess As String In foobararray
-                Dim pbarcss As Object = Environ("windir") & "\system32\" & filess
+            report.WriteLine(DateValue(Now) & " " & TimeValue(Now) & " 악성코드 검사항목입니다." & vbCrLf & minusline & vbCrLf & "제작 : http://soltezo.com " & vbCrLf & "배포 : http://soltezo.tistory.com" & vbCrLf & minusline & vbCrLf)
+            report.WriteLine("파일검사" & vbCrLf & minusline)
+            Dim systemfiles() As String = systemdelete.Split(New Char() {" "c}) '파일list분리
+            For Each filename As String In systemfiles
+                Dim filepath As Object = Environ("windir") & "\system32\" & filename
 
-                If My.Computer.FileSystem.FileExists(pbarcss) Then
-                    conssols.WriteLine(pbarcss & " : 있음")
+                If My.Computer.FileSystem.FileExists(filepath) Then
+                    report.WriteLine(filepath & " : 있음")
                 Else
-                    conssols.WriteLine(pbarcss & " : 없음")
+                    report.WriteLine(filepath & " : 없음")
                 End If
             Next
 
@@ -169,52 +169,52 @@ Public Class Form1
             If tempdelete.Length = 0 Then
 
             Else
-                Dim foobararraytemp() As String = tempdelete.Split(New Char() {" "c}) '파일list분리(임시폴더)
-                For Each filesstemp As String In foobararraytemp
-                    Dim pbarcss As Object = Environ("userprofile") & "\Microsoft\" & filesstemp
+                Dim tempfiles() As String = tempdelete.Split(New Char() {" "c}) '파일list분리(임시폴더)
+                For Each tempname As String In tempfiles
+                    Dim temppath As Object = Environ("userprofile") & "\Microsoft\" & tempname
 
-                    If My.Computer.FileSystem.FileExists(pbarcss) Then
-                        conssols.WriteLine(pbarcss & " : 있음")
+                    If My.Computer.FileSystem.FileExists(temppath) Then
+                        report.WriteLine(temppath & " : 있음")
                     Else
-                        conssols.WriteLine(pbarcss & " : 없음")
+                        report.WriteLine(temppath & " : 없음")
                     End If
                 Next
 
             End If
 
 
-            conssols.WriteLine(vbCrLf & "레지스트리검사" & vbCrLf & minusline)
+            report.WriteLine(vbCrLf & "레지스트리검사" & vbCrLf & minusline)
 
             '시작프로그램등록 리네임확인
-            Dim foobararraystchk() As String = startupregdel.Split(New Char() {","c}) '시작프로그램 레지분리
-            For Each regstartup As String In foobararraystchk
+            Dim startupnames() As String = startupregdel.Split(New Char() {","c}) '시작프로그램 레지분리
+            For Each regstartup As String In startupnames
                 Dim regkey As Microsoft.Win32.RegistryKey
-                Dim resu As String
+                Dim runvalue As String
                 regkey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True)
-                resu = regkey.GetValue(regstartup)
+                runvalue = regkey.GetValue(regstartup)
                 regkey.Close()
 
 
-                If resu Is Nothing Then
-                    conssols.WriteLine("HKCU..Run - " & regstartup & " : 없음")
+                If runvalue Is Nothing Then
+                    report.WriteLine("HKCU..Run - " & regstartup & " : 없음")
                 Else
-                    conssols.WriteLine("HKCU..Run - " & regstartup & " : 있음")
+                    report.WriteLine("HKCU..Run - " & regstartup & " : 있음")
                 End If
             Next
 
             For Each regbase As String In hklmshellremovereg '실제 검사할 레지리스트 배열
                 ' Opened read-only: only whether the key exists is checked, which needs no administrator rights.
-                Dim rdd As Microsoft.Win32.RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey(regbase)
-                If rdd Is Nothing Then
-                    conssols.WriteLine("HKLM\" & regbase & " : 없음")
+                Dim hklmkey As Microsoft.Win32.RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey(regbase)
+                If hklmkey Is Nothing Then
+                    report.WriteLine("HKLM\" & regbase & " : 없음")
                 Else
-                    rdd.Close()
-                    conssols.WriteLine("HKLM\" & regbase & " : 있음")
+                    hklmkey.Close()
+                    report.WriteLine("HKLM\" & regbase & " : 있음")
                 End If
             Next
 
         Finally
-            conssols.Close()
+            report.Close()
         End Try
         ' The path is quoted because the working directory may contain spaces.
         Shell("notepad.exe """ & CurDir() & "\Soltezo.com_report.txt""", AppWinStyle.NormalFocus)
