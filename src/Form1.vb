@@ -50,7 +50,7 @@ Public Class Form1
         '파일삭제
         Dim systemfiles() As String = systemdelete.Split(New Char() {" "c}) '파일list분리
         For Each filename As String In systemfiles
-            Dim filepath As Object = Environ("windir") & "\system32\" & filename
+            Dim filepath As String = Environ("windir") & "\system32\" & filename
 
             If System.IO.File.Exists(filepath) Then
                 Try
@@ -75,7 +75,7 @@ Public Class Form1
             ' With tempdelete empty, Split gives one empty entry, so this path is the
             ' %userprofile%\Microsoft\ folder itself. File.Exists is false for a folder, so
             ' nothing is deleted.
-            Dim temppath As Object = Environ("userprofile") & "\Microsoft\" & tempname
+            Dim temppath As String = Environ("userprofile") & "\Microsoft\" & tempname
 
             If System.IO.File.Exists(temppath) Then
                 Try
@@ -155,7 +155,7 @@ Public Class Form1
             report.WriteLine("파일검사" & vbCrLf & minusline)
             Dim systemfiles() As String = systemdelete.Split(New Char() {" "c}) '파일list분리
             For Each filename As String In systemfiles
-                Dim filepath As Object = Environ("windir") & "\system32\" & filename
+                Dim filepath As String = Environ("windir") & "\system32\" & filename
 
                 If My.Computer.FileSystem.FileExists(filepath) Then
                     report.WriteLine(filepath & " : 있음")
@@ -171,7 +171,7 @@ Public Class Form1
             Else
                 Dim tempfiles() As String = tempdelete.Split(New Char() {" "c}) '파일list분리(임시폴더)
                 For Each tempname As String In tempfiles
-                    Dim temppath As Object = Environ("userprofile") & "\Microsoft\" & tempname
+                    Dim temppath As String = Environ("userprofile") & "\Microsoft\" & tempname
 
                     If My.Computer.FileSystem.FileExists(temppath) Then
                         report.WriteLine(temppath & " : 있음")
